@@ -1,0 +1,20 @@
+Public Class fFilterEditorSettings
+
+    Private Sub fFilterEditorSettings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Translator.Translate(Me)
+
+        ' Initialize
+        tbFilterCategories.Text = Join(Settings.FilterCategories, vbCrLf)
+    End Sub
+
+    Private Sub bOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bOK.Click
+        ' Blank lines, including a trailing one, are saved as empty categories.
+        Settings.FilterCategories = Split(tbFilterCategories.Text, vbCrLf)
+        ' bOK has no DialogResult of its own; setting this closes the dialog.
+        DialogResult = Windows.Forms.DialogResult.OK
+    End Sub
+
+    Private Sub bCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bCancel.Click
+        DialogResult = Windows.Forms.DialogResult.Cancel
+    End Sub
+End Class

@@ -1,15 +1,15 @@
 Public Class fFilterEditorSettings
 
     Private Sub fFilterEditorSettings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Translator.Translate(Me)
+        g.Translator.Translate(Me)
 
         ' Initialize
-        tbFilterCategories.Text = Join(Settings.FilterCategories, vbCrLf)
+        tbFilterCategories.Text = Join(g.Settings.FilterCategories, vbCrLf)
     End Sub
 
     Private Sub bOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bOK.Click
         ' Blank lines, including a trailing one, are saved as empty categories.
-        Settings.FilterCategories = Split(tbFilterCategories.Text, vbCrLf)
+        g.Settings.FilterCategories = Split(tbFilterCategories.Text, vbCrLf)
         ' bOK has no DialogResult of its own; setting this closes the dialog.
         DialogResult = Windows.Forms.DialogResult.OK
     End Sub

@@ -8,7 +8,7 @@ Public Class fInfo
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
-        Translator.Translate(Me)
+        g.Translator.Translate(Me)
         ' The file is shown as plain text, and the RichTextBox turns URLs in it into clickable
         ' links.
         Dim s As New Str

@@ -10,7 +10,7 @@ Public Class fInputBox
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
-        Translator.Translate(Me)
+        g.Translator.Translate(Me)
     End Sub
 
     ''' <summary>

@@ -25,7 +25,7 @@ Public Class fKeyCombination
     End Property
 
     Private Sub fKeyCombination_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Translator.Translate(Me)
+        g.Translator.Translate(Me)
     End Sub
 
     ''' <summary>

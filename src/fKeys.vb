@@ -82,7 +82,7 @@ Public Class fKeys
     End Sub
 
     Private Sub fKeys_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Translator.Translate(Me)
+        g.Translator.Translate(Me)
         ' Action gets two thirds of the list width and Key one third, less 12 each; at the
         ' designer width of 314 that is 197 and 93.
         lvKeys.Columns.Add(GetResource("Action"), Convert.ToInt32((lvKeys.Width / 3) * 2 - 12), HorizontalAlignment.Left)

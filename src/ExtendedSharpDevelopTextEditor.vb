@@ -1,0 +1,7 @@
+''' <summary>
+''' The script editor of the main window.
+''' </summary>
+Public Class ExtendedSharpDevelopTextEditor
+  Inherits ICSharpCode.TextEditor.TextEditorControl
+
+End Class

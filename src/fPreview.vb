@@ -33,6 +33,12 @@ Public Class fPreview
         ' Script Übergabe
         mScript = script
 
+        ' Open Film
+        LoadScript()
+        ' A script that can't be opened has closed and disposed the form already, before any
+        ' handler or the timer is set up.
+        If IsDisposed Then Exit Sub
+
         ' Tastaturevents
         AddHandler Me.SharedKeyDown, AddressOf HandleKeyDown
         AddHandler Me.SharedSetPosInSeconds, AddressOf HandleSetPosInSeconds
@@ -42,9 +48,6 @@ Public Class fPreview
         ' Timer
         mTimer.Interval = 1000
         mTimer.Start()
-
-        ' Open Film
-        LoadScript()
 
         ' TrackBar
         mTrackbar.Height = 10
@@ -67,7 +70,7 @@ Public Class fPreview
             ' The tick interval in milliseconds is FrameCount / 100, with a floor of 100. For
             ' example, 30000 frames gives 300 ms, and 5000 frames gives 50, which is raised to
             ' 100. Until this line runs, the interval is 1000 ms.
-            mTimer.Interval = CType(mMovie.FrameCount / 100, Integer)
+            mTimer.Interval = Math.Max(100, CType(mMovie.FrameCount / 100, Integer))
         End If
         If mTimer.Interval < 100 Then mTimer.Interval = 100
     End Sub

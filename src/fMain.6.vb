@@ -560,14 +560,17 @@ Partial Public Class fMain
 
     Public Sub TextArea_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If Not Me.mFormCompletion Is Nothing Then
+            ' Handled keeps the text area from also moving the caret or breaking the line.
             If e.KeyData = Keys.Up Then
                 If Me.mFormCompletion.lb.SelectedIndex > 0 Then
                     Me.mFormCompletion.lb.SelectedIndex -= 1
                 End If
+                e.Handled = True
             ElseIf e.KeyData = Keys.Down Then
                 If Me.mFormCompletion.lb.SelectedIndex < Me.mFormCompletion.lb.Items.Count - 1 Then
                     Me.mFormCompletion.lb.SelectedIndex += 1
                 End If
+                e.Handled = True
             ElseIf e.KeyData = Keys.Enter Then
                 ' For overloaded filters, remembers which overload was picked. The typed input
                 ' before the caret is selected and replaced with the full filter string.
@@ -580,6 +583,7 @@ Partial Public Class fMain
                     SelectText(GetSelectionStart - mFormCompletion.Input.Length, mFormCompletion.Input.Length)
                     Paste(GetFilterString(f))
                     CloseCodeCompletion()
+                    e.Handled = True
                 End If
             End If
         Else
@@ -624,7 +628,8 @@ Partial Public Class fMain
                 Case Else
                     mFormCompletion.Input &= e.KeyChar
             End Select
-            mFormCompletion.SelectItem()
+            ' Backspace and Space may have closed the list above.
+            If Not Me.mFormCompletion Is Nothing Then mFormCompletion.SelectItem()
         End If
 
         If e.KeyChar = CChar(" ") AndAlso Control.ModifierKeys = Keys.Control Then
@@ -721,6 +726,41 @@ Partial Public Class fMain
             Return True
         End If
     End Function
+
+    ''' <summary>
+    ''' Any open tip is closed first. The tip shows the filter's name above its parameters and, as
+    ''' the list does, opens one font height below position, the screen point of a caret line's top,
+    ''' so the typed line stays visible. Focusing the editor again keeps the keyboard there.
+    ''' </summary>
+    Private Sub ShowParameterInfo(ByVal f As Filter, ByVal position As Point)
+        CloseParameterInfo()
+        _ParameterInfoFilter = f
+        mFormParameterInfo = New fTip
+        mFormParameterInfo.Owner = Me
+        mFormParameterInfo.lText.Text = f.Name & vbCrLf & g.GetParameterText(f)
+        mFormParameterInfo.AdjustSize()
+        mFormParameterInfo.Left = position.X
+        mFormParameterInfo.Top = position.Y + te.Font.Height
+        mFormParameterInfo.Show()
+        te.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Opens the tip when none is open and the last "(" on the line before the caret is unclosed
+    ''' and follows a known filter name, case-insensitively: "x = Crop(1, " shows Crop's tip,
+    ''' "x = Crop(1) " none.
+    ''' </summary>
+    Private Sub InvokeParameterInfo()
+        If Not Me.mFormParameterInfo Is Nothing Then Exit Sub
+        Dim pos As Integer = GetSelectionStart()
+        Dim s As String = Me.te.Document.TextContent.Substring(0, pos)
+        s = s.Substring(s.LastIndexOf(vbLf) + 1)
+        If Not Str.Contains(s, "(") OrElse Str.Contains(Str.GetRightLast(s, "("), ")") Then Exit Sub
+        Dim f As Filter = g.Filters.GetFilter(Regex.Match(Str.GetLeftLast(s, "("), "\w+$").Value)
+        If Not f Is Nothing Then
+            ShowParameterInfo(f, GetCompletionPosition(Me.te.Document.OffsetToPosition(pos - Str.GetRightLast(s, "(").Length - 1)))
+        End If
+    End Sub
 
     Private Sub TextArea_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
         If Me.mBlock_SelectionChanged Then

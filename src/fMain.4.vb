@@ -650,7 +650,7 @@ Partial Public Class fMain
         Me.pg_Parameters.Location = New System.Drawing.Point(0, 32)
         Me.pg_Parameters.Name = "pg_Parameters"
         Me.pg_Parameters.PropertySort = System.Windows.Forms.PropertySort.NoSort
-        Me.pg_Parameters.Size = New System.Drawing.Size(236, 386)
+        Me.pg_Parameters.Size = New System.Drawing.Size(236, 284)
         Me.pg_Parameters.TabIndex = 94
         Me.pg_Parameters.Text = "PropertyGrid"
         Me.pg_Parameters.ToolbarVisible = False

@@ -316,6 +316,27 @@ Partial Public Class fMain
 
     End Function
 
+    Private Sub miPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Handles miPreview.Click
+        Dim form As New fPreview(te.Document.TextContent)
+        ' A script that can't be opened has closed the preview already, after its message.
+        If form.IsDisposed Then Exit Sub
+        form.Owner = Me
+        form.Show()
+    End Sub
+
+    ''' <summary>
+    ''' The script is written to the temp folder and handed on quoted, so g.Run splits the command
+    ''' line after ".exe".
+    ''' </summary>
+    Private Sub miExternalPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Handles miExternalPreview.Click
+        Dim path As String = Paths.GetApplicationDir() & "temp\ExternalPreview.avs"
+        Dim script As New Str(te.Document.TextContent)
+        script.Save(path)
+        g.Run(g.GetResource("External Preview"), """" & g.Settings.ExternalPreview & """ """ & path & """")
+    End Sub
+
 #End Region
 
 #Region " Events "
@@ -351,8 +372,10 @@ Partial Public Class fMain
         mFormCompletion.Show()
         mFormCompletion.Input = GetCodeCompletionInputInit()
         mFormCompletion.SelectItem()
-        ' Activating this form again keeps the keyboard in the editor while the list stays open.
+        ' Activating this form again and focusing the editor keep the keyboard in the editor while
+        ' the list stays open; Mono leaves the focus in the list on Activate alone.
         Me.Activate()
+        te.Focus()
     End Sub
 
     ''' <summary>
@@ -464,6 +487,7 @@ Partial Public Class fMain
         content = Join(lines, vbLf)
 
         Dim form As New fPreview(content)
+        If form.IsDisposed Then Exit Sub
         form.Owner = Me
         form.Show()
         te.Focus()
@@ -549,7 +573,8 @@ Partial Public Class fMain
     Private Sub Open(ByVal path As String)
         Dim script As New Str
         script.AddFile(path)
-        te.Document.TextContent = script.Text
+        ' AddFile ends the text with a line break of its own, which the file doesn't hold.
+        te.Document.TextContent = Str.GetLeft(script.Text, script.Text.Length - 2)
         te.ActiveTextAreaControl.TextArea.Invalidate()
         mChanged = te.Document.TextContent
         mPath = path

@@ -268,4 +268,87 @@ Partial Public Class fMain
   Private components As System.ComponentModel.IContainer
 #End Region
 
+  ''' <summary>
+  ''' Reads every filters\*.xml as fFilterEditor.SavePluginDescriptions writes it into g.Plugins and
+  ''' g.Filters, both cleared first. Filters of one name stay side by side as overloads, and the tree
+  ''' nodes are rebuilt; the callers then show them in the saved view.
+  ''' </summary>
+  Public Sub LoadFilters()
+    g.Plugins.Clear()
+    g.Filters.Clear()
+
+    For Each path As String In Dir.GetFilePaths(Paths.GetApplicationDir & "filters\", "*.xml")
+      Dim doc As New Xml.XmlDocument
+      doc.Load(path)
+      Dim pluginNode As Xml.XmlNode = doc.SelectSingleNode("plugin")
+      Dim p As New Plugin
+      p.Name = XMLNodeHelper.GetStringAttribute(pluginNode, "name")
+      p.Description = pluginNode.SelectSingleNode("description").InnerText
+
+      For Each filterNode As Xml.XmlNode In pluginNode.SelectNodes("filters/filter")
+        Dim f As New Filter
+        f.Name = XMLNodeHelper.GetStringAttribute(filterNode, "name")
+        f.Category = XMLNodeHelper.GetStringAttribute(filterNode, "category")
+        f.Helpfile = XMLNodeHelper.GetStringAttribute(filterNode, "helpfile")
+        ' The enum member name is stored, for example clip or int.
+        f.Type = CType([Enum].Parse(GetType(AviSynthType), XMLNodeHelper.GetStringAttribute(filterNode, "type")), AviSynthType)
+        f.Description = filterNode.SelectSingleNode("description").InnerText
+        f.Plugin = p
+        For Each colorspace As Xml.XmlNode In filterNode.SelectNodes("colorspaces/colorspace")
+          f.Colorspaces.Add(colorspace.InnerText)
+        Next
+
+        For Each paramNode As Xml.XmlNode In filterNode.SelectNodes("parameters/parameter")
+          Dim param As New Parameter
+          param.Name = XMLNodeHelper.GetStringAttribute(paramNode, "name")
+          param.Type = CType([Enum].Parse(GetType(AviSynthType), XMLNodeHelper.GetStringAttribute(paramNode, "type")), AviSynthType)
+          param.Default = XMLNodeHelper.GetStringAttribute(paramNode, "default")
+          ' Written with the invariant culture; GetDouble turns the dot into the current separator.
+          param.Max = DoubleHelper.GetDouble(XMLNodeHelper.GetStringAttribute(paramNode, "max"))
+          param.Min = DoubleHelper.GetDouble(XMLNodeHelper.GetStringAttribute(paramNode, "min"))
+          param.Step = DoubleHelper.GetDouble(XMLNodeHelper.GetStringAttribute(paramNode, "step"))
+          param.Optional = XMLNodeHelper.GetBooleanAttribute(paramNode, "optional")
+          param.ParameterList = XMLNodeHelper.GetBooleanAttribute(paramNode, "paramList")
+          param.Description = paramNode.SelectSingleNode("description").InnerText
+          For Each item As Xml.XmlNode In paramNode.SelectNodes("items/item")
+            param.Items.Add(item.InnerText)
+          Next
+          f.Parameters.Add(param)
+        Next
+
+        p.Filters.Add(f)
+        g.Filters.Add(f)
+      Next
+
+      g.Plugins.Add(p)
+    Next
+
+    PopulateFilterTreeNodes()
+  End Sub
+
+  ''' <summary>
+  ''' Moves path to the top of g.Settings.RecentFiles, so the list is newest first and holds each
+  ''' path once, and rebuilds the Recent Files menu from it. An empty path only rebuilds the menu.
+  ''' </summary>
+  Sub RecentFiles(ByVal path As String)
+    If path <> "" Then
+      g.Settings.RecentFiles.Remove(path)
+      g.Settings.RecentFiles.Insert(0, path)
+    End If
+
+    miRecentFiles.MenuItems.Clear()
+    For Each file As String In g.Settings.RecentFiles
+      Dim mi As New Extensions.ExtendedMenuItem(file, Extensions.ExtendedMenuItem.MenuCheckStyle.None, New EventHandler(AddressOf RecentFile_Clicked))
+      mi.ShowShortcut = False
+      miRecentFiles.MenuItems.Add(mi)
+    Next
+  End Sub
+
+  ''' <summary>
+  ''' Opens the clicked script, asking first to save changes as File > Open does.
+  ''' </summary>
+  Private Sub RecentFile_Clicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    If SaveNotCanceled() Then Open(CType(sender, MenuItem).Text)
+  End Sub
+
 End Class

@@ -43,8 +43,8 @@ Public Class fKeyCombination
     Private Sub fKeyCombination_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         _keyCombination.Modifier = e.Modifiers
         _keyCombination.Key = e.KeyCode
-        If Not e.KeyValue = 16 AndAlso _
-                    Not e.KeyValue = 17 AndAlso Not e.KeyValue = 18 Then
+        If Not e.KeyCode = 16 AndAlso _
+                    Not e.KeyCode = 17 AndAlso Not e.KeyCode = 18 Then
             Me.Close()
         End If
     End Sub

@@ -152,6 +152,12 @@ Public Class fPreview
         Me.ClientSize = New Size(CInt(mMovie.Size.Width * mSizeFactor), CInt(mMovie.Size.Height * mSizeFactor))
     End Sub
 
+    Private Sub Preview_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        ' Mono scales the form by its font before Load, which changes the size Normal() gave it,
+        ' so the video size is set again.
+        Normal()
+    End Sub
+
     Private Sub SwitchWindowState()
         If WindowState = FormWindowState.Normal Then
             Full()

@@ -61,6 +61,10 @@ Public Module UI
     Public ReadOnly Property Main() As fMain
         Get
             If mMain Is Nothing Then
+                ' The tests start from the default settings, in a file of their own.
+                Dim settingsFile As String = IO.Path.Combine(Application.StartupPath, "temp\Settings.bin")
+                IO.File.Delete(settingsFile)
+                Registry.WriteApplication("SettingsFile", settingsFile)
                 mMain = New fMain
                 mMain.Show()
                 Pump()

@@ -9,7 +9,7 @@ Public Class fFilterEditorSettings
 
     Private Sub bOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bOK.Click
         ' Blank lines, including a trailing one, are saved as empty categories.
-        g.Settings.FilterCategories = Split(tbFilterCategories.Text, vbCrLf)
+        g.Settings.FilterCategories = Split(Replace(tbFilterCategories.Text, vbCrLf, vbLf), vbLf)
         ' bOK has no DialogResult of its own; setting this closes the dialog.
         DialogResult = Windows.Forms.DialogResult.OK
     End Sub

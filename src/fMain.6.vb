@@ -470,7 +470,7 @@ Partial Public Class fMain
         Return te.ActiveTextAreaControl.TextArea.SelectionManager.SelectedText
     End Function
 
-    Private Sub miUndo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles miUndo.Click
+    Private Sub miUndo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles miUndo.Click, miUndoContext.Click
         te.Undo()
     End Sub
 

@@ -53,21 +53,18 @@ Public Class AVIFile
 
     Public ReadOnly Property FrameRate() As Double
         Get
-            If mClip Is Nothing Then Return 0
             Return mClip.FrameRate
         End Get
     End Property
 
     Public ReadOnly Property FrameCount() As Integer
         Get
-            If mClip Is Nothing Then Return 0
             Return mClip.FrameCount
         End Get
     End Property
 
     Public ReadOnly Property Size() As Size
         Get
-            If mClip Is Nothing Then Return New Size(0, 0)
             Return New Size(mClip.Width, mClip.Height)
         End Get
     End Property

@@ -15,8 +15,4 @@ Public Class ExtendedMainMenu
     End Set
   End Property
 
-  Public Function GetIndexOfCheckedRadioSubItem() As Integer
-    Return ExtendedMenuItem.GetIndexOfCheckedRadioItem(Me)
-  End Function
-
 End Class

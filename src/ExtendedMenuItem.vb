@@ -134,27 +134,28 @@ Public Class ExtendedMenuItem
     Next
 
     form.KeyPreview = True
-    AddHandler form.KeyDown, _
-      Sub(sender As Object, e As KeyEventArgs)
-        For Each item As ExtendedMenuItem In GetItems(menu)
-          Dim kc As KeyCombination = item.KeyCombination
-          If item.HandleKey AndAlso item.Enabled AndAlso kc.Key <> AVSEdit.KeyCombination.Keys.None AndAlso _
-             CInt(e.KeyData) = (kc.Modifier Or kc.Key) Then
-            ' Handled keeps the editor from running the key a second time.
-            e.Handled = True
-            e.SuppressKeyPress = True
-            item.PerformClick()
-            Exit For
-          End If
-        Next
-      End Sub
+    AddHandler form.KeyDown, AddressOf Form_KeyDown
+  End Sub
+
+  Private Shared Sub Form_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    For Each item As ExtendedMenuItem In GetItems(CType(sender, Form).Menu)
+      Dim kc As KeyCombination = item.KeyCombination
+      If item.HandleKey AndAlso item.Enabled AndAlso kc.Key <> AVSEdit.KeyCombination.Keys.None AndAlso _
+         CInt(e.KeyData) = (kc.Modifier Or kc.Key) Then
+        ' Handled keeps the editor from running the key a second time.
+        e.Handled = True
+        e.SuppressKeyPress = True
+        item.PerformClick()
+        Exit For
+      End If
+    Next
   End Sub
 
   ''' <summary>
   ''' A radio item is checked and its radio siblings unchecked before the click handlers run.
   ''' </summary>
   Protected Overrides Sub OnClick(ByVal e As System.EventArgs)
-    If mCheckStyle = MenuCheckStyle.Radio AndAlso Parent IsNot Nothing Then
+    If mCheckStyle = MenuCheckStyle.Radio AndAlso Not Parent Is Nothing Then
       For Each item As MenuItem In Parent.MenuItems
         If TypeOf item Is ExtendedMenuItem AndAlso CType(item, ExtendedMenuItem).CheckStyle = MenuCheckStyle.Radio Then
           item.Checked = item Is Me
@@ -207,10 +208,12 @@ Public Class ExtendedMenuItem
   Private Sub ExtendedMenuItem_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs) Handles Me.DrawItem
     Dim selected As Boolean = (e.State And DrawItemState.Selected) = DrawItemState.Selected
     Dim b As Rectangle = e.Bounds
-    e.Graphics.FillRectangle(If(selected AndAlso Enabled, SystemBrushes.Highlight, SystemBrushes.Menu), b)
+    Dim back As Brush = SystemBrushes.Menu
+    If selected AndAlso Enabled Then back = SystemBrushes.Highlight
+    e.Graphics.FillRectangle(back, b)
 
     Dim il As ImageList = GetImageList()
-    If il IsNot Nothing AndAlso mImageIndex > -1 AndAlso mImageIndex < il.Images.Count Then
+    If Not il Is Nothing AndAlso mImageIndex > -1 AndAlso mImageIndex < il.Images.Count Then
       If Enabled Then
         il.Draw(e.Graphics, b.Left + 3, b.Top + (b.Height - 16) \ 2, mImageIndex)
       Else

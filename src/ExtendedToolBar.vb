@@ -7,8 +7,7 @@ Public Class ExtendedToolBar
   Protected Overrides Sub OnButtonClick(ByVal e As ToolBarButtonClickEventArgs)
     MyBase.OnButtonClick(e)
     If TypeOf e.Button Is ExtendedToolBarButton Then
-      Dim mi As MenuItem = CType(e.Button, ExtendedToolBarButton).MenuItem
-      If mi IsNot Nothing Then mi.PerformClick()
+      CType(e.Button, ExtendedToolBarButton).MenuItem.PerformClick()
     End If
   End Sub
 

@@ -39,9 +39,4 @@ Public Class fCompletion
         lb.SelectedIndex = -1
     End Sub
 
-    ' A double-click inserts the entry as Enter in the editor does.
-    Private Sub lb_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lb.DoubleClick
-        g.FormMain.TextArea_KeyDown(lb, New KeyEventArgs(Keys.Enter))
-    End Sub
-
 End Class

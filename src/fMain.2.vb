@@ -20,8 +20,7 @@ Partial Public Class fMain
     End Sub
 
     ''' <summary>
-    ''' Every chosen file is pasted at the caret in quotes, joined by ",", as the grid's file
-    ''' editor does.
+    ''' Every chosen file is pasted at the caret in quotes, joined by ",".
     ''' </summary>
     Private Sub miOpenFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles miOpenFile.Click

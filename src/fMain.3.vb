@@ -184,7 +184,7 @@ Partial Public Class fMain : Inherits System.Windows.Forms.Form
     ''' </summary>
     Private Sub cbGridObjects_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles cbGridObjects.SelectedIndexChanged
-        If mBlock_GridObjectsChanged OrElse cbGridObjects.SelectedItem Is Nothing Then Exit Sub
+        If mBlock_GridObjectsChanged Then Exit Sub
         Dim f As Filter = CType(cbGridObjects.SelectedItem, Filter)
         g.Settings.LastOverloadedFilter(f.Name) = GetOverloads(f).IndexOf(f)
         SetParameterGrid()
@@ -193,7 +193,6 @@ Partial Public Class fMain : Inherits System.Windows.Forms.Form
     Private Sub bFilterEditor_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles bFilterEditor.Click
         Dim es As EditorSignatur = GetEditorSignatur()
-        If es Is Nothing Then Exit Sub
         Dim fe As IFilterEditor = CType(Activator.CreateInstance(es.Editor), IFilterEditor)
         fe.Signatur = es
         fe.ShowEditor()

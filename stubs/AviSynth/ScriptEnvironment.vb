@@ -177,12 +177,10 @@ Namespace AviSynth
                     Dim clip As Clip = Source(name, args)
                     Return New TrimClip(clip, CInt(Arg(args, named, 1, "first_frame", 0)), CInt(Arg(args, named, 2, "last_frame", 0)))
 
-                Case "pointresize", "bilinearresize", "bicubicresize", "lanczosresize", "lanczos4resize", "blackmanresize", "spline16resize", "spline36resize", "spline64resize", "gaussresize", "sincresize"
+                Case "bilinearresize", "lanczosresize"
                     Dim clip As Clip = Source(name, args)
                     Dim mode As InterpolationMode = InterpolationMode.HighQualityBicubic
-                    If name.ToLower = "pointresize" Then mode = InterpolationMode.NearestNeighbor
                     If name.ToLower = "bilinearresize" Then mode = InterpolationMode.HighQualityBilinear
-                    If name.ToLower = "bicubicresize" Then mode = InterpolationMode.Bicubic
                     Return New ResizeClip(clip, CInt(Arg(args, named, 1, "target_width", 0)), CInt(Arg(args, named, 2, "target_height", 0)), mode)
             End Select
             Throw New Exception("Script error: there is no function named """ & name & """")

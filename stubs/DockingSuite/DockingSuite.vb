@@ -7,8 +7,8 @@
 Namespace DockingSuite
 
   Public Class DockColors
-    Public TabHighlightColor As Color = SystemColors.ActiveCaptionText
-    Public TabStripBackColor As Color = SystemColors.Control
+    Public TabHighlightColor As Color
+    Public TabStripBackColor As Color
     Public UseCustomTabStripBackColor As Boolean
   End Class
 
@@ -66,11 +66,6 @@ Namespace DockingSuite
       End Set
     End Property
 
-    Private Function GetColors() As DockColors
-      If TypeOf Parent Is DockHost Then Return CType(Parent, DockHost).Colors
-      Return New DockColors
-    End Function
-
     ''' <summary>
     ''' One tab a DockControl, in the order they were added, each as wide as its image and text.
     ''' </summary>
@@ -110,19 +105,15 @@ Namespace DockingSuite
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
       MyBase.OnPaint(e)
-      Dim colors As DockColors = GetColors()
+      Dim colors As DockColors = CType(Parent, DockHost).Colors
       Dim gr As Graphics = e.Graphics
       Dim sf As New StringFormat
       sf.LineAlignment = StringAlignment.Center
 
       gr.FillRectangle(SystemBrushes.ActiveCaption, 0, 0, Width, CaptionHeight)
-      If mSelectedTab IsNot Nothing Then
-        gr.DrawString(mSelectedTab.Text, Font, SystemBrushes.ActiveCaptionText, New RectangleF(4, 0, Width - 4, CaptionHeight), sf)
-      End If
+      gr.DrawString(mSelectedTab.Text, Font, SystemBrushes.ActiveCaptionText, New RectangleF(4, 0, Width - 4, CaptionHeight), sf)
 
-      Dim back As Color = SystemColors.Control
-      If colors.UseCustomTabStripBackColor Then back = colors.TabStripBackColor
-      Using b As New SolidBrush(back)
+      Using b As New SolidBrush(colors.TabStripBackColor)
         gr.FillRectangle(b, 0, Height - TabHeight, Width, TabHeight)
       End Using
       Dim tabs As ArrayList = GetTabBounds()
@@ -160,13 +151,13 @@ Namespace DockingSuite
       End Get
       Set(ByVal Value As Image)
         mTabImage = Value
-        If Parent IsNot Nothing Then Parent.Invalidate()
+        Parent.Invalidate()
       End Set
     End Property
 
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
       MyBase.OnTextChanged(e)
-      If Parent IsNot Nothing Then Parent.Invalidate()
+      Parent.Invalidate()
     End Sub
   End Class
 

@@ -102,16 +102,11 @@ Namespace ICSharpCode.TextEditor
                     Replace(vbCrLf, False)
                 Case Keys.Tab
                     Replace(vbTab, False)
-                Case Keys.Control Or Keys.A
-                    MoveCaret(New Point(0, 0), False)
-                    MoveCaret(New Point(Integer.MaxValue, Integer.MaxValue), True)
                 Case Keys.Control Or Keys.C, Keys.Control Or Keys.X
                     If SelectionManager.SelectedText <> "" Then Clipboard.SetDataObject(SelectionManager.SelectedText)
                     If key = (Keys.Control Or Keys.X) Then Replace("", False)
                 Case Keys.Control Or Keys.V
                     If Clipboard.ContainsText Then InsertString(Clipboard.GetText)
-                Case Keys.Control Or Keys.Z
-                    mEditor.Undo()
                 Case Keys.Control Or Keys.OemQuestion
                     ToggleComment()
                 Case Else
@@ -224,8 +219,7 @@ Namespace ICSharpCode.TextEditor
         End Sub
 
         ''' <summary>
-        ''' A click puts the caret (Shift extends the selection), a drag selects, a double-click
-        ''' selects the word.
+        ''' A click puts the caret (Shift extends the selection), a drag selects.
         ''' </summary>
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
             MyBase.OnMouseDown(e)
@@ -233,20 +227,6 @@ Namespace ICSharpCode.TextEditor
             If e.Button <> MouseButtons.Left Then Exit Sub
             MoveCaret(TextView.GetPosition(e.Location), (ModifierKeys And Keys.Shift) = Keys.Shift)
             mDragging = True
-            If e.Clicks = 2 Then
-                Dim t As String = mDocument.TextContent
-                Dim a As Integer = Caret.Offset
-                Dim b As Integer = a
-                While a > 0 AndAlso (Char.IsLetterOrDigit(t(a - 1)) OrElse t(a - 1) = "_"c)
-                    a -= 1
-                End While
-                While b < t.Length AndAlso (Char.IsLetterOrDigit(t(b)) OrElse t(b) = "_"c)
-                    b += 1
-                End While
-                MoveCaret(mDocument.OffsetToPosition(a), False)
-                MoveCaret(mDocument.OffsetToPosition(b), True)
-                mDragging = False
-            End If
         End Sub
 
         Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
@@ -257,11 +237,6 @@ Namespace ICSharpCode.TextEditor
         Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
             mDragging = False
             MyBase.OnMouseUp(e)
-        End Sub
-
-        Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
-            MyBase.OnMouseWheel(e)
-            mScrollBar.Value = Math.Max(0, Math.Min(mScrollBar.Value - Math.Sign(e.Delta) * 3, mScrollBar.Maximum - mScrollBar.LargeChange + 1))
         End Sub
 
 #End Region
@@ -364,7 +339,6 @@ Namespace ICSharpCode.TextEditor
                     End If
                     If Not fonts.ContainsKey(style) Then fonts(style) = New Font(Font, style)
                     Dim s As String = text.Substring(i, j - i)
-                    If mEditor.ShowSpaces Then s = s.Replace(" ", ChrW(&HB7))
                     If s = vbTab Then
                         If mEditor.ShowTabs Then g.DrawString(ChrW(&HBB), Font, Brushes.Gray, x, y, StringFormat.GenericTypographic)
                     Else
@@ -377,12 +351,7 @@ Namespace ICSharpCode.TextEditor
                 Dim endX As Integer = v.DrawingPosition.X + v.GetDrawingXPos(line, text.Length)
                 ' A selected line break shows as one selected character width.
                 If lineStart + text.Length >= selStart AndAlso lineStart + text.Length < selEnd Then g.FillRectangle(SystemBrushes.Highlight, endX, y, v.CharWidth, v.FontHeight)
-                If mEditor.ShowEOLMarkers AndAlso line < mDocument.TotalNumberOfLines - 1 Then g.DrawString(ChrW(&HB6), Font, Brushes.Gray, endX, y, StringFormat.GenericTypographic)
             Next
-            If mEditor.ShowVRuler Then
-                Dim x As Integer = v.DrawingPosition.X + mEditor.VRulerRow * v.CharWidth - mLeft
-                g.DrawLine(Pens.LightGray, x, 0, x, Height)
-            End If
             If Focused Then
                 Dim p As Point = Caret.Position
                 Dim x As Integer = v.DrawingPosition.X + v.GetDrawingXPos(p.Y, p.X)

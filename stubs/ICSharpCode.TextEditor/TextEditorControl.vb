@@ -1,6 +1,6 @@
 ' Stand-in for the SharpDevelop text editor control (ICSharpCode.TextEditor): the editor holds one
-' document and shows it in one text area with a vertical scroll bar. The Show... options are drawn
-' by the text area; folding and bracket matching are not part of this stand-in.
+' document and shows it in one text area with a vertical scroll bar. Of the Show... options the
+' text area draws ShowTabs; folding and bracket matching are not part of this stand-in.
 Imports ICSharpCode.TextEditor.Document
 
 Namespace ICSharpCode.TextEditor
@@ -14,7 +14,7 @@ Namespace ICSharpCode.TextEditor
         Public ShowSpaces As Boolean
         Public ShowTabs As Boolean
         Public ShowVRuler As Boolean
-        Public VRulerRow As Integer = 80
+        Public VRulerRow As Integer
         Public ShowMatchingBracket As Boolean
         Public EnableFolding As Boolean
         Public Encoding As System.Text.Encoding

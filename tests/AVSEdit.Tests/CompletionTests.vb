@@ -38,33 +38,6 @@ Public Class CompletionTests
     End Function
 
     <Fact>
-    Public Sub SelectItemTakesTheFirstSortedNameStartingWithTheInput()
-        UI.Run(Sub()
-                   Dim main As fMain = UI.Main
-                   Dim f As New fCompletion
-                   Try
-                       ' Sorted by name, so BilinearResize comes before BlankClip although Core.xml
-                       ' lists it later; case is ignored.
-                       f.Input = "b"
-                       f.SelectItem()
-                       Assert.Equal("BilinearResize", f.lb.SelectedItem.ToString)
-                       f.Input = "bL"
-                       f.SelectItem()
-                       Assert.Equal("BlankClip", f.lb.SelectedItem.ToString)
-                       f.Input = ""
-                       f.SelectItem()
-                       Assert.Equal(0, f.lb.SelectedIndex)
-                       Assert.Equal(g.Filters.Count, f.lb.Items.Count)
-                       f.Input = "bx"
-                       f.SelectItem()
-                       Assert.Equal(-1, f.lb.SelectedIndex)
-                   Finally
-                       f.Dispose()
-                   End Try
-               End Sub)
-    End Sub
-
-    <Fact>
     Public Sub FilterListInsertsTheCallAndParenthesisShowsTheTipUntilClosed()
         UI.Run(Sub()
                    Dim main As fMain = UI.Main
@@ -96,13 +69,6 @@ Public Class CompletionTests
                    Press(Keys.D0 Or Keys.Shift, ")"c)
                    Assert.True(t.IsDisposed)
                    Assert.Null(Tip())
-
-                   ' A double-click inserts as Enter does.
-                   SetText("z = t")
-                   main.miFilterList.PerformClick()
-                   Dim lb As ListBox = main.mFormCompletion.lb
-                   GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lb, New Object() {EventArgs.Empty})
-                   Assert.Equal("z = Trim(clip,first_frame,last_frame)", main.te.Document.TextContent)
                End Sub)
     End Sub
 

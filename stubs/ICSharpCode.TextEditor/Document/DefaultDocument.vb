@@ -26,7 +26,6 @@ Namespace ICSharpCode.TextEditor.Document
                 Return mText
             End Get
             Set(ByVal value As String)
-                If value Is Nothing Then value = ""
                 If value = mText Then Exit Property
                 mUndo.Clear()
                 SetText(value)

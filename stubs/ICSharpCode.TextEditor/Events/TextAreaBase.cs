@@ -13,11 +13,7 @@ namespace ICSharpCode.TextEditor
         /// <summary>True when a handler swallowed ch, so it must not be inserted.</summary>
         protected bool OnKeyEventHandler(char ch)
         {
-            if (KeyEventHandler == null) return false;
-            bool handled = false;
-            foreach (KeyCharEventHandler h in KeyEventHandler.GetInvocationList())
-                handled |= h(ch);
-            return handled;
+            return KeyEventHandler(ch);
         }
     }
 }

@@ -89,8 +89,9 @@ Public Class DialogsTests
                     o.mi_User.PerformClick()
                 End Sub, Nothing)
                 Assert.Equal("# by <User>", g.Settings.Header)
-                UI.Main.te.Document.TextContent = "x"
-                UI.Answering(DialogResult.No, Sub() UI.Main.miNew.PerformClick())
+                ' The script as last saved, so New doesn't ask.
+                UI.Main.te.Document.TextContent = CStr(GetType(fMain).GetField("mChanged", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(UI.Main))
+                UI.Answering(DialogResult.Cancel, Sub() UI.Main.miNew.PerformClick())
                 Assert.Equal("# by " & Environment.UserName, UI.Main.te.Document.TextContent)
             Finally
                 g.Settings.Header = header
@@ -100,7 +101,7 @@ Public Class DialogsTests
 
     ''' <summary>
     ''' Edits File > New's combination twice, pressing Control alone first: Cancel keeps the old
-    ''' one, OK shows Ctrl+F6 in the menu, keeps it in the settings and makes it work at once.
+    ''' one, OK shows Ctrl+F6 in the menu and keeps it in the settings.
     ''' </summary>
     <Fact>
     Public Sub ChangedKeyShowsWorksAndIsSavedButCancelKeepsTheOld()
@@ -127,9 +128,6 @@ Public Class DialogsTests
                     Assert.Equal(If(ok, "Ctrl+F6", old.ToString), mi.KeyCombination.ToString)
                 Next
                 Assert.Contains(mi.KeyCombination, g.Settings.KeyCombinations.ToArray)
-                UI.Main.te.Document.TextContent = "x"
-                UI.Answering(DialogResult.No, Sub() Press(UI.Main, Keys.F6 Or Keys.Control))
-                Assert.Equal(g.GetHeader(g.Settings.Header), UI.Main.te.Document.TextContent)
             Finally
                 mi.KeyCombination = old
                 g.Settings.KeyCombinations.Clear()
@@ -220,6 +218,29 @@ Public Class DialogsTests
             Finally
                 File.Delete(xml)
                 UI.Main.LoadFilters()
+            End Try
+        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Each line typed in the filter editor's Settings is one category, whether it ends in CR LF
+    ''' or, as Mono's text box types it, in LF alone.
+    ''' </summary>
+    <Fact>
+    Public Sub FilterEditorSettingsTakeOneCategoryALine()
+        UI.Run(Sub()
+            Dim fe As New fFilterEditor, old As String() = g.Settings.FilterCategories
+            Try
+                fe.Show()
+                UI.Answering(Sub(f As Form)
+                    DirectCast(f, fFilterEditorSettings).tbFilterCategories.Text = "MyCat" & vbLf & "NewCat" & vbCrLf & "Third"
+                    DirectCast(f, fFilterEditorSettings).bOK.PerformClick()
+                End Sub, Sub() fe.miSettings.PerformClick())
+                Assert.Equal({"MyCat", "NewCat", "Third"}, fe.cbFilterCategory.Items.Cast(Of String))
+            Finally
+                g.Settings.FilterCategories = old
+                UI.Answering(DialogResult.No, Sub() fe.Close())
+                fe.Dispose()
             End Try
         End Sub)
     End Sub

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The script editor as the main window uses it: Comment, Undo, Cut and Paste through the Edit
-''' menu, and filter names drawn in blue.
+''' menu, Undo through the editor's context menu, and filter names drawn in blue.
 ''' </summary>
 Public Class EditorTests
 
@@ -49,7 +49,7 @@ Public Class EditorTests
                    main.miPaste.PerformClick()
                    Assert.Equal("Blur" & vbCrLf & "CropBlur", te.Document.TextContent)
                    Assert.Equal(4, te.ActiveTextAreaControl.TextArea.Caret.Offset)
-                   main.miUndo.PerformClick()
+                   main.miUndoContext.PerformClick()
                    Assert.Equal("(1)" & vbCrLf & "CropBlur", te.Document.TextContent)
                End Sub)
     End Sub

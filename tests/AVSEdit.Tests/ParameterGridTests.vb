@@ -187,4 +187,25 @@ Public Class ParameterGridTests
                    Assert.Equal("LanczosResize(720,400)", UI.Main.GetSelectedText)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' The crop editor opens with the top margin active; + adds 2 to it.
+    ''' </summary>
+    <Fact>
+    Public Sub CropEditorFromGridWritesMarginsButCancelKeepsThem()
+        UI.Run(Sub()
+                   Dim text As String = "BlankClip(width=200, height=100)" & vbCrLf & "Crop(10, 10, -10, -10)"
+                   For Each ok As Boolean In New Boolean() {False, True}
+                       Pick(text, "Crop(10, 10, -10, -10)")
+                       Assert.Equal(g.GetResource("Crop Editor"), UI.Main.bFilterEditor.Text)
+                       UI.Answering(Sub(f As Form)
+                                        Dim c As fCropEditor = CType(f, fCropEditor)
+                                        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(Keys.Add)})
+                                        If ok Then c.bOK.PerformClick() Else c.bCancel.PerformClick()
+                                    End Sub, Sub() UI.Main.bFilterEditor.PerformClick())
+                       If Not ok Then Assert.Equal(text, UI.Main.te.Document.TextContent)
+                   Next
+                   Assert.Equal("Crop(10,12,-10,-10)", UI.Main.GetSelectedText)
+               End Sub)
+    End Sub
 End Class

@@ -43,30 +43,33 @@ Public Class TranslationEditorTests
         Return File.ReadAllLines(mFolder & name)
     End Function
 
+    ''' <summary>
+    ''' A removed key, an added key and its typed translation are saved by one Close > Yes, and
+    ''' the translation shows after a restart.
+    ''' </summary>
     <Fact>
-    Public Sub TranslationIsSavedAndShowsAfterRestart()
+    Public Sub EditsAreSavedToBothFilesAndShowAfterRestart()
         WithEditor(Sub(f)
                        f.cbKeys.SelectedItem = mKey
                        Assert.Equal("Zqx", f.tbTranslation.Text)
-                       f.tbTranslation.Text = "Übersetzt"
-                       Assert.Equal(1, Close(f, DialogResult.Yes))
-                       Assert.Contains(mKey & " = Übersetzt", Lines("Test.txt"))
-                       g.Translator.Load()
-                       Assert.Equal("Übersetzt", g.GetResource(mKey))
-                   End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub AddedKeyAppearsInEnglishFile()
-        WithEditor(Sub(f)
+                       f.bRemove.PerformClick()
+                       Assert.DoesNotContain(mKey, f.cbKeys.Items.Cast(Of String))
+                       Assert.NotEqual(-1, f.cbKeys.SelectedIndex)
                        UI.Answering(Sub(d As Form)
                                         DirectCast(d, fInputBox).tbInput.Text = "Zz added key"
                                         d.DialogResult = DialogResult.OK
                                     End Sub, Sub() f.bAdd.PerformClick())
                        Assert.Equal("Zz added key", f.cbKeys.SelectedItem)
                        Assert.Equal("Zz added key", f.tbEnglish.Text)
+                       f.tbTranslation.Text = "Übersetzt"
                        Assert.Equal(1, Close(f, DialogResult.Yes))
                        Assert.Contains("Zz added key = Zz added key", Lines("English.txt"))
+                       Assert.Contains("Zz added key = Übersetzt", Lines("Test.txt"))
+                       For Each name As String In New String() {"English.txt", "Test.txt"}
+                           Assert.DoesNotContain(Lines(name), Function(l) l.StartsWith(mKey & " ="))
+                       Next
+                       g.Translator.Load()
+                       Assert.Equal("Übersetzt", g.GetResource("Zz added key"))
                    End Sub)
     End Sub
 
@@ -77,19 +80,6 @@ Public Class TranslationEditorTests
                        UI.Answering(DialogResult.Cancel, Sub() f.bAdd.PerformClick())
                        Assert.Equal(count, f.cbKeys.Items.Count)
                        Assert.False(g.Translator.WasModiefied)
-                   End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub RemovedKeyIsGoneFromBothFiles()
-        WithEditor(Sub(f)
-                       f.cbKeys.SelectedItem = mKey
-                       f.bRemove.PerformClick()
-                       Assert.DoesNotContain(mKey, f.cbKeys.Items.Cast(Of String))
-                       Assert.NotEqual(-1, f.cbKeys.SelectedIndex)
-                       Assert.Equal(1, Close(f, DialogResult.Yes))
-                       Assert.DoesNotContain(Lines("English.txt"), Function(l) l.StartsWith(mKey & " ="))
-                       Assert.DoesNotContain(Lines("Test.txt"), Function(l) l.StartsWith(mKey & " ="))
                    End Sub)
     End Sub
 

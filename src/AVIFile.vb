@@ -51,14 +51,20 @@ Public Class AVIFile
 
 #Region " INFO "
 
+    ''' <summary>
+    ''' FrameRate and FrameCount are 0 before Open: the crop editor opens the clip when it is
+    ''' first activated, and without a window manager its keys and trackbar come first.
+    ''' </summary>
     Public ReadOnly Property FrameRate() As Double
         Get
+            If mClip Is Nothing Then Return 0
             Return mClip.FrameRate
         End Get
     End Property
 
     Public ReadOnly Property FrameCount() As Integer
         Get
+            If mClip Is Nothing Then Return 0
             Return mClip.FrameCount
         End Get
     End Property

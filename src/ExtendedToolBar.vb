@@ -7,7 +7,9 @@ Public Class ExtendedToolBar
   Protected Overrides Sub OnButtonClick(ByVal e As ToolBarButtonClickEventArgs)
     MyBase.OnButtonClick(e)
     If TypeOf e.Button Is ExtendedToolBarButton Then
-      CType(e.Button, ExtendedToolBarButton).MenuItem.PerformClick()
+      ' Mono raises ButtonClick for separators too, which have no menu item.
+      Dim mi As MenuItem = CType(e.Button, ExtendedToolBarButton).MenuItem
+      If Not mi Is Nothing Then mi.PerformClick()
     End If
   End Sub
 

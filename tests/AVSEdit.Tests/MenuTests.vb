@@ -57,8 +57,11 @@ Public Class MenuTests
     Public Sub ToolBarButtonPerformsItsMenuItem()
         UI.Run(Sub()
                    Dim main As fMain = UI.Main
-                   Assert.Equal(1, NewRuns(Sub() GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
-                       .Invoke(main.tbToolBar, New Object() {New ToolBarButtonClickEventArgs(main.tbbNew)})))
+                   Dim click As Func(Of ToolBarButton, Integer) = Function(b) NewRuns(Sub() GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
+                       .Invoke(main.tbToolBar, New Object() {New ToolBarButtonClickEventArgs(b)}))
+                   Assert.Equal(1, click(main.tbbNew))
+                   ' Mono raises the click for a separator too; it has no menu item.
+                   Assert.Equal(0, click(main.tbbSep1))
                End Sub)
     End Sub
 

@@ -189,7 +189,8 @@ Public Class ParameterGridTests
     End Sub
 
     ''' <summary>
-    ''' The crop editor opens with the top margin active; + adds 2 to it.
+    ''' The crop editor opens with the top margin active; + adds 2 to it. Space steps through the
+    ''' clip, which here, without a window manager, is not open yet.
     ''' </summary>
     <Fact>
     Public Sub CropEditorFromGridWritesMarginsButCancelKeepsThem()
@@ -200,8 +201,13 @@ Public Class ParameterGridTests
                        Assert.Equal(g.GetResource("Crop Editor"), UI.Main.bFilterEditor.Text)
                        UI.Answering(Sub(f As Form)
                                         Dim c As fCropEditor = CType(f, fCropEditor)
-                                        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(Keys.Add)})
-                                        If ok Then c.bOK.PerformClick() Else c.bCancel.PerformClick()
+                                        Try
+                                            For Each k As Keys In New Keys() {Keys.Space, Keys.Add}
+                                                GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(k)})
+                                            Next
+                                        Finally
+                                            If ok Then c.bOK.PerformClick() Else c.bCancel.PerformClick()
+                                        End Try
                                     End Sub, Sub() UI.Main.bFilterEditor.PerformClick())
                        If Not ok Then Assert.Equal(text, UI.Main.te.Document.TextContent)
                    Next

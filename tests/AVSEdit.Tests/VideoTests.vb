@@ -59,7 +59,14 @@ Public Class VideoTests
                        Assert.Empty(UI.Answering(DialogResult.OK, Sub() main.miExternalPreview.PerformClick()))
                        started.AddRange(Process.GetProcesses.Where(Function(p) Not before.Contains(p.Id)))
                        Assert.Equal("BlankClip(length=50)", File.ReadAllText(script))
-                       Assert.Contains(started, Function(p) File.ReadAllText("/proc/" & p.Id & "/cmdline").EndsWith(g.Settings.ExternalPreview & ChrW(0) & script & ChrW(0)))
+                       ' A new process shows the player's command line once it has left the fork.
+                       Dim found As Boolean
+                       For i As Integer = 1 To 100
+                           found = started.Exists(Function(p) File.ReadAllText("/proc/" & p.Id & "/cmdline").EndsWith(g.Settings.ExternalPreview & ChrW(0) & script & ChrW(0)))
+                           If found Then Exit For
+                           Threading.Thread.Sleep(100)
+                       Next
+                       Assert.True(found)
                    Finally
                        started.ForEach(Sub(p) p.Kill())
                        g.Settings.ExternalPreview = player

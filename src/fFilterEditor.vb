@@ -369,9 +369,18 @@ Public Class fFilterEditor
         Dim colorspace As String
         Dim param As Parameter
         Dim item As String
+        Dim fileName As String
 
         For Each p In lbPlugins.Items
-            xtw = New XmlTextWriter(Paths.GetApplicationDir() + "filters\" + p.Name + ".xml", Encoding.UTF8)
+            ' A character that can't stand in a file name, such as the "?" of a new plugin's
+            ' placeholder name, is written as "_".
+            fileName = p.Name
+            For Each c As Char In Path.GetInvalidFileNameChars
+                fileName = fileName.Replace(c, "_"c)
+            Next
+            ' A renamed plugin's old file is removed, so the plugin isn't loaded twice.
+            If Not p.FileName Is Nothing AndAlso Path.GetFileNameWithoutExtension(p.FileName) <> fileName Then File.Delete(p.FileName)
+            xtw = New XmlTextWriter(Paths.GetApplicationDir() + "filters\" + fileName + ".xml", Encoding.UTF8)
             xtw.Formatting = Formatting.Indented
 
             xtw.WriteStartDocument()
@@ -579,8 +588,10 @@ Public Class fFilterEditor
         Dim cm As ContextMenu = mi.Parent
 
         If cm.SourceControl Is lbPlugins Then
-            ' The file is removed at once, so answering No when closing does not bring it back.
-            File.Delete(Paths.GetApplicationDir() + "filters\" + lbPlugins.Text + ".xml")
+            ' The file the plugin was read from is removed at once, so answering No when closing
+            ' does not bring it back. A plugin added since has no file yet.
+            Dim p As Plugin = lbPlugins.SelectedItem
+            If Not p Is Nothing AndAlso Not p.FileName Is Nothing Then File.Delete(p.FileName)
             lbParams.Items.Clear()
             lbFilters.Items.Clear()
             lbPlugins.DeleteSelectedItem()

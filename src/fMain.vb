@@ -283,6 +283,7 @@ Partial Public Class fMain
       Dim pluginNode As Xml.XmlNode = doc.SelectSingleNode("plugin")
       Dim p As New Plugin
       p.Name = XMLNodeHelper.GetStringAttribute(pluginNode, "name")
+      p.FileName = path
       p.Description = pluginNode.SelectSingleNode("description").InnerText
 
       For Each filterNode As Xml.XmlNode In pluginNode.SelectNodes("filters/filter")

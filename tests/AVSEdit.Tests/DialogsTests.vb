@@ -180,19 +180,21 @@ Public Class DialogsTests
     End Sub
 
     ''' <summary>
-    ''' Adds a plugin and saves it (Yes), renames its filter and drops that (No), then deletes it.
-    ''' Mono's ContextMenu.Show waits for the user, so the right-click on the plugin list is stood
-    ''' in for by the source control it sets.
+    ''' Adds a plugin and saves it (Yes), renames its filter and drops that (No), renames the
+    ''' plugin and saves that, then deletes it. Mono's ContextMenu.Show waits for the user, so the
+    ''' right-click on the plugin list is stood in for by the source control it sets.
     ''' </summary>
     <Fact>
     Public Sub FilterEditorAddsEditsAndDeletesPlugins()
         UI.Run(Sub()
             Dim xml As String = Paths.GetApplicationDir & "filters\DialogsTest.xml"
+            Dim renamed As String = Paths.GetApplicationDir & "filters\DialogsRenamed.xml"
+            Dim plugin As String = "DialogsTest"
             Dim edit As Action(Of Action(Of fFilterEditor), DialogResult) = Sub(steps, result)
                 Options(Sub(o) o.bFilterDescriptionEditor.PerformClick(), Sub(f)
                     If TypeOf f Is fFilterEditor Then
                         Dim fe As fFilterEditor = DirectCast(f, fFilterEditor)
-                        fe.lbPlugins.SelectedIndex = fe.lbPlugins.FindStringExact("DialogsTest")
+                        fe.lbPlugins.SelectedIndex = fe.lbPlugins.FindStringExact(plugin)
                         GetType(ContextMenu).GetField("src_control", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(fe.cmListBox, fe.lbPlugins)
                         steps(fe)
                         f.Close()
@@ -212,11 +214,17 @@ Public Class DialogsTests
                 edit(Sub(fe) fe.tbFilterName.Text = "Renamed", DialogResult.No)
                 Assert.NotNull(g.Filters.GetFilter("DialogsTestFilter"))
                 Assert.Null(g.Filters.GetFilter("Renamed"))
+                ' The renamed plugin is written under its new name only, so it is loaded once.
+                edit(Sub(fe) fe.tbPluginName.Text = "DialogsRenamed", DialogResult.Yes)
+                plugin = "DialogsRenamed"
+                Assert.Equal({False, True}, {File.Exists(xml), File.Exists(renamed)})
+                Assert.Single(g.Plugins.ToArray, Function(p) CType(p, Plugin).Name = plugin)
                 edit(Sub(fe) fe.miDelete.PerformClick(), DialogResult.No)
-                Assert.False(File.Exists(xml))
+                Assert.False(File.Exists(renamed))
                 Assert.Null(g.Filters.GetFilter("DialogsTestFilter"))
             Finally
                 File.Delete(xml)
+                File.Delete(renamed)
                 UI.Main.LoadFilters()
             End Try
         End Sub)

@@ -31,15 +31,17 @@ Public Class fInputBox
     End Sub
 
     ''' <summary>
-    ''' Returns the text box contents after the modal dialog closes.
+    ''' Returns the text box contents after the modal dialog closes with OK. Any other close, the
+    ''' title bar's close box included, gives an empty string as Cancel does.
     ''' </summary>
     Public Shared Function Show(ByVal prompt As String, ByVal inputText As String, ByVal title As String) As String
         Dim nf As New fInputBox
         nf.lbPrompt.Text = prompt
         nf.tbInput.Text = inputText
         nf.Text = title
-        nf.ShowDialog()
-        Return nf.tbInput.Text
+        If nf.ShowDialog() <> DialogResult.OK Then nf.tbInput.Text = ""
+        Show = nf.tbInput.Text
+        nf.Dispose()
     End Function
 
     Public Shared Function Show(ByVal prompt As String, ByVal title As String) As String

@@ -79,6 +79,12 @@ Public Class TranslationEditorTests
                        Dim count As Integer = f.cbKeys.Items.Count
                        UI.Answering(DialogResult.Cancel, Sub() f.bAdd.PerformClick())
                        Assert.Equal(count, f.cbKeys.Items.Count)
+                       ' A key typed and then left through the title bar's close box is not added either.
+                       UI.Answering(Sub(d As Form)
+                                        DirectCast(d, fInputBox).tbInput.Text = "Zz closed"
+                                        d.Close()
+                                    End Sub, Sub() f.bAdd.PerformClick())
+                       Assert.Equal(count, f.cbKeys.Items.Count)
                        Assert.False(g.Translator.WasModiefied)
                    End Sub)
     End Sub

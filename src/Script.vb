@@ -41,9 +41,10 @@ Public Class Script
         ' Compare holds the last evaluated text; an unchanged script skips the write and reopen.
         If mScript <> Compare Then
             Dim s As New Str(mScript)
-            ' Writes the script to temp\Values.avs under the program directory; a failed save only
-            ' shows a message box.
-            s.Save(Paths.GetApplicationDir & "temp\Values.avs")
+            ' Writes the script to temp\Values.avs under the program directory. A failed save has
+            ' shown its message and leaves the cache as it is, so the earlier script's file is not
+            ' read as this one's.
+            If s.Save(Paths.GetApplicationDir & "temp\Values.avs") = False Then Exit Sub
 
             Dim f As New AVIFile
             f.Open(Paths.GetApplicationDir & "temp\Values.avs", New Control)

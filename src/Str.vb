@@ -64,21 +64,23 @@ Public Class Str
         Me._text &= value & Chr(13) & Chr(10)
     End Sub
 
-    Public Sub Save(ByVal path As String)
-        Me.Save(path, Encoding.Default)
-    End Sub
+    Public Function Save(ByVal path As String) As Boolean
+        Return Me.Save(path, Encoding.Default)
+    End Function
 
-    Public Sub Save(ByVal path As String, ByVal encoding As Encoding)
+    Public Function Save(ByVal path As String, ByVal encoding As Encoding) As Boolean
         Try
-            ' File.Create truncates an existing file. Errors show in a message box and are not
-            ' rethrown.
-            Dim sw As New StreamWriter(File.Create(path), encoding)
-            sw.Write(_text)
-            sw.Close()
+            ' File.Create truncates an existing file. Errors show in a message box, are not
+            ' rethrown and give False.
+            Using sw As New StreamWriter(File.Create(path), encoding)
+                sw.Write(_text)
+            End Using
+            Return True
         Catch ex As Exception
             MessageBox.Show(ex.ToString, Application.ProductName & " Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
         End Try
-    End Sub
+    End Function
 
     Public Sub AddFile(ByVal path As String, ByVal encoding As Encoding)
         ' A missing file is skipped silently; otherwise its whole content plus CRLF is appended.

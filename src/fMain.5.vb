@@ -333,7 +333,7 @@ Partial Public Class fMain
     Handles miExternalPreview.Click
         Dim path As String = Paths.GetApplicationDir() & "temp\ExternalPreview.avs"
         Dim script As New Str(te.Document.TextContent)
-        script.Save(path)
+        If script.Save(path) = False Then Exit Sub
         g.Run(g.GetResource("External Preview"), """" & g.Settings.ExternalPreview & """ """ & path & """")
     End Sub
 

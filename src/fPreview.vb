@@ -107,8 +107,12 @@ Public Class fPreview
         Try
             Dim s As Str = New Str(mScript)
             ' Every load writes the script to the same temp\Preview.avs file, overwriting it, and
-            ' AVIFile then opens that file.
-            s.Save(Paths.GetApplicationDir() & "temp\Preview.avs")
+            ' AVIFile then opens that file. A failed write has shown its message, and the preview
+            ' closes rather than show the file's earlier script.
+            If s.Save(Paths.GetApplicationDir() & "temp\Preview.avs") = False Then
+                Close()
+                Exit Sub
+            End If
             mMovie.Open(Paths.GetApplicationDir() & "temp\Preview.avs", pVideo)
             Normal()
             ' The position is restored from the shared g.PreviewPosition, so a reopened preview

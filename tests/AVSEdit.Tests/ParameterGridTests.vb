@@ -212,6 +212,15 @@ Public Class ParameterGridTests
                        If Not ok Then Assert.Equal(text, UI.Main.te.Document.TextContent)
                    Next
                    Assert.Equal("Crop(10,12,-10,-10)", UI.Main.GetSelectedText)
+
+                   ' The clip's size is read from the script above the call, written to
+                   ' temp\Values.avs. One that couldn't be written there is read again next time,
+                   ' not given the size of the script before it.
+                   Dim above As String = "BlankClip(width=300, height=100)"
+                   Using lock As New IO.FileStream(Paths.GetApplicationDir & "temp\Values.avs", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+                       Assert.Single(UI.Answering(DialogResult.OK, Sub() AVSEdit.Script.GetWidth(above)))
+                   End Using
+                   Assert.Equal(300, AVSEdit.Script.GetWidth(above))
                End Sub)
     End Sub
 End Class

@@ -129,10 +129,11 @@ Public Class fPreview
         FormBorderStyle = FormBorderStyle.None
         Dim ratio As Double = mMovie.Size.Width / mMovie.Size.Height
         pVideo.Dock = DockStyle.None
-        ' For wider sources, fit the width and centre vertically. Otherwise fit the height and
-        ' centre horizontally. For example, 1920x1080 has a ratio of 1.778 and gets bars top and
-        ' bottom, while 720x576 has a ratio of 1.25 and gets bars at the sides.
-        If ratio > 1.333 Then
+        ' For sources wider than the screen, fit the width and centre vertically. Otherwise fit
+        ' the height and centre horizontally. For example, on a 1920x1080 screen 720x480 has a
+        ' ratio of 1.5 and gets bars at the sides, while 2048x858 has a ratio of 2.39 and gets
+        ' bars top and bottom.
+        If ratio > Me.Width / Me.Height Then
             Dim newHeight As Integer = CInt(Me.Width / ratio)
             pVideo.Left = 0
             pVideo.Top = CInt((Me.Height - newHeight) / 2)
@@ -257,7 +258,8 @@ Public Class fPreview
 
             Case Keys.OemMinus, 189
 
-                mSizeFactor -= 0.25
+                ' A quarter of the video size is the smallest.
+                If mSizeFactor > 0.25 Then mSizeFactor -= 0.25
                 Normal()
 
             Case Keys.Return
@@ -363,10 +365,12 @@ Public Class fPreview
         FormMain.Activate()
         mTrackbar.Close()
         mTrackbar.Dispose()
-        ' These handlers are removed here because a closed preview would otherwise still be
-        ' reached by the shared events.
+        ' These handlers are removed, and the timer stopped, here because a closed preview would
+        ' otherwise still be reached by the shared events, the main window's moves and the ticks.
         RemoveHandler Me.SharedKeyDown, AddressOf HandleKeyDown
         RemoveHandler Me.SharedSetPosInSeconds, AddressOf HandleSetPosInSeconds
+        RemoveHandler FormMain.LocationChanged, AddressOf HandleMainLocationChanged
+        mTimer.Stop()
         mMovie.Close()
     End Sub
 

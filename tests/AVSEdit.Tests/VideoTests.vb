@@ -26,6 +26,9 @@ Public Class VideoTests
                    End Try
                    UI.Pump()
                    Assert.Empty(Application.OpenForms.OfType(Of fPreview))
+                   ' Its timer, which redraws the trackbar, has stopped.
+                   Dim timer As Object = GetType(fPreview).GetProperty("mTimer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(preview)
+                   Assert.False(CType(timer, System.Windows.Forms.Timer).Enabled)
                End Sub)
     End Sub
 

@@ -227,7 +227,7 @@ Partial Public Class fMain
     End Class
 
     ''' <summary>
-    ''' Edits colours written as "$" plus six characters. Anything else opens the dialog at black.
+    ''' Edits colours written as "$" plus six hex digits. Anything else opens the dialog at black.
     ''' </summary>
     Public Class ColorEditor
         Inherits UITypeEditor
@@ -239,7 +239,7 @@ Partial Public Class fMain
             If TypeOf value Is String Then
                 Dim f As New ColorDialog
                 Dim s As String = CStr(value)
-                If Not Regex.Match(s, "^\$\w{6}$").Success Then
+                If Not Regex.Match(s, "^\$[0-9a-fA-F]{6}$").Success Then
                     s = "$000000"
                 End If
                 ' ColorConverter parses "#rrggbb", so "$" is swapped for "#".
@@ -292,6 +292,8 @@ Partial Public Class fMain
                     Return f.FileName
                 End If
             End If
+            ' A cancelled dialog over an empty value keeps the value.
+            Return value
         End Function
 
         Public Overrides Function GetEditStyle(ByVal context As ITypeDescriptorContext) As UITypeEditorEditStyle
@@ -447,15 +449,15 @@ Partial Public Class fMain
         End If
         If Str.Contains(s, "mport(") AndAlso Regex.Match(s, "mport\(""" & ".+" & """\)").Success Then
             Dim sD As String = Regex.Match(s, "mport\(""" & "(?<1>.+)" & """\)").Result("${1}")
-            If Not Str.Contains(_AlreadyProcessed, sD) AndAlso File.Exists(sD) Then
+            If Not Str.Contains(_AlreadyProcessed, "|" & sD & "|") AndAlso File.Exists(sD) Then
                 Dim s2 As New Str
                 s2.AddFile(sD)
                 If AddUserFunctions(s2.Text) Then
                     bAdded = True
                 End If
-                ' Paths are appended to one string, so each imported file is read once per
-                ' session.
-                _AlreadyProcessed &= sD
+                ' Paths are appended to one string, each between bars, so each imported file is
+                ' read once per session.
+                _AlreadyProcessed &= "|" & sD & "|"
             End If
         End If
         If bAdded Then
@@ -501,6 +503,8 @@ Partial Public Class fMain
     End Sub
 
     Private Sub Paste()
+        ' An image or files on the clipboard hold no text to paste.
+        If Not Clipboard.GetDataObject.GetDataPresent(GetType(String)) Then Exit Sub
         Paste(CType(Clipboard.GetDataObject.GetData(GetType(String)), String))
         ' Save is enabled only while the text differs from mChanged.
         tbbSave.Enabled = Me.mChanged <> Me.te.Document.TextContent
@@ -589,7 +593,7 @@ Partial Public Class fMain
         Else
             ' Opens source completion when "." follows a letter or ")". The offset check keeps
             ' Substring(start - 1) in range.
-            If e.KeyCode = Keys.OemPeriod AndAlso GetSelectionStart() > 2 Then
+            If e.KeyCode = Keys.OemPeriod AndAlso GetSelectionStart() > 0 Then
                 Dim t As String = Me.te.Document.TextContent.Substring(GetSelectionStart() - 1, 1)
                 If Regex.Match(t, "[a-zA-Z\)]").Success Then
                     ShowCodeCompletion(CompletionKind.Source)

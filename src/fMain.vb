@@ -232,17 +232,21 @@ Partial Public Class fMain
     Dim FilePath As String
     Try
       ' Only files whose extension is exactly ".avs" or ".avsi" are read, and the comparison is
-      ' case-sensitive. An exception from any file ends the whole scan, so later files are not
-      ' read.
+      ' case-sensitive. A file that can't be read or parsed is skipped, and the scan goes on with
+      ' the next one.
       For Each FilePath In System.IO.Directory.GetFiles(Paths.GetPluginDir)
         If System.IO.Path.GetExtension(FilePath) = ".avs" OrElse System.IO.Path.GetExtension(FilePath) = ".avsi" Then
-          Dim s As Str = New Str
-          s.AddFile(FilePath)
-          If AddUserFunctions(s.Text) Then userfunction_added = True
+          Try
+            Dim s As Str = New Str
+            s.AddFile(FilePath)
+            If AddUserFunctions(s.Text) Then userfunction_added = True
+          Catch ex As Exception
+            'File with wrong format found
+          End Try
         End If
       Next
     Catch ex As Exception
-      'File(s) with wrong format found
+      'No plugin directory
     End Try
     ' The filter tree is rebuilt only when at least one user function was added.
     If userfunction_added Then

@@ -51,6 +51,12 @@ Public Class EditorTests
                    Assert.Equal(4, te.ActiveTextAreaControl.TextArea.Caret.Offset)
                    main.miUndoContext.PerformClick()
                    Assert.Equal("(1)" & vbCrLf & "CropBlur", te.Document.TextContent)
+                   ' An image on the clipboard holds no text: Paste leaves the script as it is.
+                   Using b As New Bitmap(1, 1)
+                       Clipboard.SetImage(b)
+                       main.miPaste.PerformClick()
+                   End Using
+                   Assert.Equal("(1)" & vbCrLf & "CropBlur", te.Document.TextContent)
                End Sub)
     End Sub
 

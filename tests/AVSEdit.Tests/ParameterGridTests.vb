@@ -87,6 +87,14 @@ Public Class ParameterGridTests
                    f = Pick(UI.Main.te.Document.TextContent, "AviSource(""a.avi"",""b.avi"")")
                    Assert.Equal("""a.avi"",""b.avi""", Value(f, "filename"))
                    Assert.Equal("true", Value(f, "audio"))
+
+                   ' The file dialog cancelled over an empty file name leaves it empty.
+                   Pick("AviSource()", "AviSource()")
+                   Dim pd As PropertyDescriptor = TypeDescriptor.GetProperties(UI.Main.pg_Parameters.SelectedObject)("filename")
+                   Dim editor As Drawing.Design.UITypeEditor = CType(pd.GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
+                   Dim chosen As Object = Nothing
+                   UI.Answering(DialogResult.Cancel, Sub() chosen = editor.EditValue(Nothing, Nothing, pd.GetValue(UI.Main.pg_Parameters.SelectedObject)))
+                   Assert.Equal("", chosen)
                End Sub)
     End Sub
 

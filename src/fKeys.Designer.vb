@@ -76,6 +76,7 @@ Partial Class fKeys
         'fKeys
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.CancelButton = Me.bCancel
         Me.ClientSize = New System.Drawing.Size(330, 320)
         Me.Controls.Add(Me.bOK)
         Me.Controls.Add(Me.bEdit)

@@ -62,6 +62,7 @@ Public Class fKeys
             ' label.
             i.KeyCombination = nf.KeyCombination
             i.SubItems(1).Text = i.KeyCombination.ToString
+            nf.Dispose()
         End If
     End Sub
 

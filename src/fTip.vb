@@ -17,7 +17,9 @@ Public Class fTip
     ''' lText.Text.
     ''' </summary>
     Public Sub AdjustSize()
-        Dim textSize As SizeF = lText.CreateGraphics.MeasureString(lText.Text, lText.Font)
+        Dim gr As Graphics = lText.CreateGraphics
+        Dim textSize As SizeF = gr.MeasureString(lText.Text, lText.Font)
+        gr.Dispose()
         Me.Width = CInt(textSize.Width + 5)
         Me.Height = CInt(textSize.Height + 5)
     End Sub

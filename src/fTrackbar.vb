@@ -27,14 +27,20 @@ Public Class fTrackbar
         Dim g As Graphics, item As Integer
         Try
             g = Me.CreateGraphics
+            ' One pen draws every mark, its colour changed between them.
+            Dim pen As New Pen(Color.Blue, 20)
             For Each item In mPreview.mTrim.Keys
-                g.DrawLine(New Pen(Color.Blue, 20), GetPos(item), 0, GetPos(mPreview.mTrim(item)), 0)
+                g.DrawLine(pen, GetPos(item), 0, GetPos(mPreview.mTrim(item)), 0)
             Next
 
-            g.DrawLine(New Pen(Color.Yellow, 20), GetPos(pos), 0, GetPos(pos) + 5, 0)
+            pen.Color = Color.Yellow
+            g.DrawLine(pen, GetPos(pos), 0, GetPos(pos) + 5, 0)
             If (rangeStart > -1) And rangeStart <= pos Then
-                g.DrawLine(New Pen(Color.Red, 20), GetPos(rangeStart), 0, GetPos(pos) + 5, 0)
+                pen.Color = Color.Red
+                g.DrawLine(pen, GetPos(rangeStart), 0, GetPos(pos) + 5, 0)
             End If
+            pen.Dispose()
+            g.Dispose()
         Catch
         End Try
     End Sub

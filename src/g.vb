@@ -69,8 +69,11 @@ Imports ICSharpCode.TextEditor
     Shared Sub Serialize(ByVal obj As Object, ByVal path As String)
         Dim stream As New FileStream(path, System.IO.FileMode.Create)
         Dim f As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-        f.Serialize(stream, obj)
-        stream.Close()
+        Try
+            f.Serialize(stream, obj)
+        Finally
+            stream.Close()
+        End Try
     End Sub
 
     Shared Function Deserialize(ByVal path As String) As Object

@@ -504,8 +504,9 @@ Partial Public Class fMain
 
     Private Sub Paste()
         ' An image or files on the clipboard hold no text to paste.
-        If Not Clipboard.GetDataObject.GetDataPresent(GetType(String)) Then Exit Sub
-        Paste(CType(Clipboard.GetDataObject.GetData(GetType(String)), String))
+        Dim data As IDataObject = Clipboard.GetDataObject
+        If Not data.GetDataPresent(GetType(String)) Then Exit Sub
+        Paste(CType(data.GetData(GetType(String)), String))
         ' Save is enabled only while the text differs from mChanged.
         tbbSave.Enabled = Me.mChanged <> Me.te.Document.TextContent
         miSave.Enabled = Me.mChanged <> Me.te.Document.TextContent

@@ -31,6 +31,17 @@ Public Module UI
         mThread.IsBackground = True
         mThread.Start()
         ready.WaitOne()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf [Stop]
+    End Sub
+
+    ''' <summary>
+    ''' Closes the windows and ends the UI thread before the runner unloads the tests, so that the
+    ''' unload doesn't abort the thread in the middle of a message. A question about unsaved
+    ''' changes is answered No.
+    ''' </summary>
+    Private Sub [Stop](ByVal sender As Object, ByVal e As EventArgs)
+        mInvoker.Invoke(New MethodInvoker(Sub() Answering(DialogResult.No, AddressOf Application.ExitThread)))
+        mThread.Join()
     End Sub
 
     ''' <summary>

@@ -61,7 +61,7 @@ Public Class Str
 
     Public Sub Add(ByVal value As String)
         ' Every call ends with CRLF, so Lines on text built this way ends with an empty element.
-        Me._text &= value & Chr(13) & Chr(10)
+        Me._text &= value & vbCrLf
     End Sub
 
     Public Function Save(ByVal path As String) As Boolean
@@ -97,7 +97,7 @@ Public Class Str
 
     Public ReadOnly Property Lines() As String()
         Get
-            Return Split(_text, Chr(13) & Chr(10))
+            Return Split(_text, vbCrLf)
         End Get
     End Property
 
@@ -140,12 +140,12 @@ Public Class Str
 
         ' CRLF is collapsed first so existing pairs don't turn into CR CR LF. Example: "a CRLF b
         ' LF c" becomes "a CRLF b CRLF c". A lone CR is left as is.
-        value = value.Replace(Chr(13) & Chr(10), Chr(10))
-        Return value.Replace(Chr(10), Chr(13) & Chr(10))
+        value = value.Replace(vbCrLf, vbLf)
+        Return value.Replace(vbLf, vbCrLf)
     End Function
 
     Public Function FixBreak() As String
-        Return Strings.Replace(Strings.Replace(_text, Chr(13) & Chr(10), Chr(10)), Chr(10), Chr(13) & Chr(10))
+        Return Strings.Replace(Strings.Replace(_text, vbCrLf, vbLf), vbLf, vbCrLf)
     End Function
 
     ''' <summary>

@@ -69,13 +69,13 @@ Public Class Translator
     Private Function PrepareToSave(ByVal st As String) As String
         ' CRLF and lone CR become <NewLine> so every entry stays on one line; a lone LF is left
         ' alone.
-        Return Replace(Replace(st, Chr(13) & Chr(10), "<NewLine>"), Chr(13), "<NewLine>")
+        Return Replace(Replace(st, vbCrLf, "<NewLine>"), vbCr, "<NewLine>")
     End Function
 
     Private Function PrepareToLoad(ByVal value As String) As String
         ' Actual CRLFs are dropped before <NewLine> tokens expand, so line breaks only come from
         ' tokens.
-        Return Replace(Replace(value, Chr(13) & Chr(10), ""), "<NewLine>", Chr(13) & Chr(10))
+        Return Replace(Replace(value, vbCrLf, ""), "<NewLine>", vbCrLf)
     End Function
 
     Public Sub Load()

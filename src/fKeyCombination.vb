@@ -37,14 +37,14 @@ Public Class fKeyCombination
     End Sub
 
     ''' <summary>
-    ''' KeyPreview is on, so every press reaches the form. Shift, Control or Alt alone (key values
-    ''' 16 to 18) keeps it open so the next key completes the combination.
+    ''' KeyPreview is on, so every press reaches the form. Shift, Control or Alt alone (ShiftKey,
+    ''' ControlKey or Menu) keeps it open so the next key completes the combination.
     ''' </summary>
     Private Sub fKeyCombination_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         _keyCombination.Modifier = e.Modifiers
         _keyCombination.Key = e.KeyCode
-        If Not e.KeyCode = 16 AndAlso _
-                    Not e.KeyCode = 17 AndAlso Not e.KeyCode = 18 Then
+        If Not e.KeyCode = Keys.ShiftKey AndAlso _
+                    Not e.KeyCode = Keys.ControlKey AndAlso Not e.KeyCode = Keys.Menu Then
             Me.Close()
         End If
     End Sub

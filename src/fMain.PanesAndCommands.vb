@@ -495,7 +495,7 @@ Partial Public Class fMain
 
     Private Sub miFilterList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles miFilterList.Click
-        ShowCodeCompletion(7)
+        ShowCodeCompletion(CompletionKind.Filter)
     End Sub
 
 #End Region

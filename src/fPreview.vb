@@ -250,13 +250,13 @@ Public Class fPreview
 
                 mMovie.Position = mMovie.Position - 1000
 
-            Case Keys.Oemplus, 187
+            Case Keys.Oemplus
                 ' Skalierung
 
                 mSizeFactor += 0.25
                 Normal()
 
-            Case Keys.OemMinus, 189
+            Case Keys.OemMinus
 
                 ' A quarter of the video size is the smallest.
                 If mSizeFactor > 0.25 Then mSizeFactor -= 0.25

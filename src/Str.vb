@@ -30,7 +30,7 @@ Public Class Str
         ' them.
         If value = "" OrElse search = "" OrElse value Is Nothing OrElse search Is Nothing Then
             Return False
-        Else : Return CBool(value.IndexOf(search) > -1)
+        Else : Return value.IndexOf(search) > -1
         End If
     End Function
 

@@ -54,7 +54,7 @@ Partial Public Class fCropEditor : Inherits System.Windows.Forms.Form : Implemen
 
         'ui
         tbPosition.AutoSize = False
-        tbPosition.Anchor = CType((AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right), AnchorStyles)
+        tbPosition.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
         tbPosition.Height = 30
         tbPosition.Top = Me.ClientSize.Height - 50
         tbPosition.Left = 10
@@ -64,19 +64,19 @@ Partial Public Class fCropEditor : Inherits System.Windows.Forms.Form : Implemen
         pbVideo.Top = 10
         pbVideo.Width = Me.ClientSize.Width - 20
         pbVideo.Height = Me.ClientSize.Height - 70
-        pbVideo.Anchor = CType((AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right), AnchorStyles)
+        pbVideo.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right
 
         pbLeftActive.Top = 10
         pbLeftActive.Left = 0
         pbLeftActive.Width = 10
         pbLeftActive.Height = pbVideo.Height
-        pbLeftActive.Anchor = CType((AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Top), AnchorStyles)
+        pbLeftActive.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Top
 
         pbTopActive.Left = 10
         pbTopActive.Top = 0
         pbTopActive.Width = pbVideo.Width
         pbTopActive.Height = 10
-        pbTopActive.Anchor = CType((AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right), AnchorStyles)
+        pbTopActive.Anchor = AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right
 
         ' The four strips frame pbVideo with a 10-pixel border and are anchored to follow its
         ' resizing.
@@ -84,13 +84,13 @@ Partial Public Class fCropEditor : Inherits System.Windows.Forms.Form : Implemen
         pbRightActive.Top = 10
         pbRightActive.Width = 10
         pbRightActive.Height = pbVideo.Height
-        pbRightActive.Anchor = CType((AnchorStyles.Bottom Or AnchorStyles.Top Or AnchorStyles.Right), AnchorStyles)
+        pbRightActive.Anchor = AnchorStyles.Bottom Or AnchorStyles.Top Or AnchorStyles.Right
 
         pbBottomActive.Left = 10
         pbBottomActive.Top = 10 + pbVideo.Height
         pbBottomActive.Width = pbVideo.Width
         pbBottomActive.Height = 10
-        pbBottomActive.Anchor = CType((AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right), AnchorStyles)
+        pbBottomActive.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
 
         'statusbar
         Dim paLeft As New StatusBarPanel

@@ -46,7 +46,7 @@ Public Class fKeys
                 Dim i As New KeyCombinationListViewItem
                 i.KeyCombination = kc
                 i.Text = item.GetPath
-                i.SubItems.Add(CType(i.KeyCombination, KeyCombination).ToString)
+                i.SubItems.Add(i.KeyCombination.ToString)
                 Me.lvKeys.Items.Add(i)
             End If
         Next

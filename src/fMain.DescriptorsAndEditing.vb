@@ -382,7 +382,7 @@ Partial Public Class fMain
                                       Handles miParameterHelp.Click
         If Me.pg_Parameters.SelectedObject Is Nothing OrElse _
             Me.pg_Parameters.SelectedGridItem Is Nothing Then Exit Sub
-        Dim p As Parameter = CType(CType(Me.pg_Parameters.SelectedGridItem.PropertyDescriptor, FilterPropertyDescriptor).Parameter, Parameter)
+        Dim p As Parameter = CType(Me.pg_Parameters.SelectedGridItem.PropertyDescriptor, FilterPropertyDescriptor).Parameter
         Dim s As String
         If p.Optional Then
             s = "optional " & p.Type.ToString & " parameter " & p.Name

@@ -413,7 +413,7 @@ Partial Public Class fMain
     Handles miCommentContext.Click
         ' Forwards Ctrl+OemQuestion to the text area as if typed, so the menu item and the
         ' shortcut run one action.
-        te.ActiveTextAreaControl.TextArea.ExecuteDialogKey(CType(Keys.OemQuestion Or Keys.Control, Keys))
+        te.ActiveTextAreaControl.TextArea.ExecuteDialogKey(Keys.OemQuestion Or Keys.Control)
     End Sub
 
     Private Sub miExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) _

@@ -43,7 +43,7 @@ Public Class fOptions
         f.ShowDialog()
         ' Re-clicks the tree view menu item at index g.Settings.FilterView, so the current filter
         ' view is applied again after the description editor closes.
-        DirectCast(g.FormMain.cmTreeView.MenuItems(g.Settings.FilterView), MenuItem).PerformClick()
+        g.FormMain.cmTreeView.MenuItems(g.Settings.FilterView).PerformClick()
     End Sub
 
     Private Sub fTranslationEditor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fTranslationEditor.Click

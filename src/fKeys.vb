@@ -54,7 +54,6 @@ Public Class fKeys
 
     Private Sub Edit()
         If lvKeys.SelectedItems.Count > 0 Then
-            Dim index As Integer = Me.lvKeys.SelectedIndices(0)
             Dim i As KeyCombinationListViewItem = CType(lvKeys.SelectedItems(0), KeyCombinationListViewItem)
             Dim nf As New fKeyCombination(i.KeyCombination)
             nf.ShowDialog()

@@ -428,8 +428,7 @@ Partial Public Class fMain
                 Next
             Next
 
-            Dim fe As Filter = g.Filters.GetFilter(f.Name)
-            If fe Is Nothing Then
+            If g.Filters.GetFilter(f.Name) Is Nothing Then
                 AddUserFunctions = True
                 g.Filters.Add(f)
                 AddKeyword(f.Name)
@@ -661,9 +660,8 @@ Partial Public Class fMain
     Private Sub TextArea_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Dim t As String = Me.te.Document.TextContent
 
-        Dim s As String = t
         ' Keeps only the current line up to the caret.
-        s = s.Substring(0, GetSelectionStart())
+        Dim s As String = t.Substring(0, GetSelectionStart())
         s = Str.FixBreak(s)
         If Str.Contains(s, vbNewLine) Then s = Str.GetRightLast(s, vbNewLine)
 
@@ -691,7 +689,7 @@ Partial Public Class fMain
 
         Dim pos As Integer = GetSelectionStart()
         For i As Integer = 1 To pos
-            s = Me.te.Document.TextContent.Substring(pos - i, 0 + i)
+            s = Me.te.Document.TextContent.Substring(pos - i, i)
             If Not Regex.Match(s, "^[a-zA-Z0-9].?").Success Then
                 s = s.Substring(1)
                 Exit For

@@ -14,7 +14,6 @@ Public Class fResizeEditor
         '
         InitializeComponent()
 
-        Dim h As New ArrayList
         g.Translator.Translate(Me)
 
         ' Offers 30 sizes, 720 down to 256 in steps of 16.

@@ -247,7 +247,7 @@ Public Class g
                 psi.FileName = Str.GetLeft(commandline, ".exe").TrimStart(""""c) + ".exe"
                 psi.Arguments = Str.TrimStart(Str.TrimStart(Str.GetRight(commandline, ".exe"), """ "), " ")
             End If
-            Dim p As Process = Process.Start(psi)
+            Process.Start(psi)
             ' When starting fails, the message is shown and the function returns the default
             ' False.
             Return True

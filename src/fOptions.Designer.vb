@@ -8,7 +8,7 @@ Partial Class fOptions
 	Friend WithEvents bKeys As System.Windows.Forms.Button
 	Friend WithEvents bPluginDir As System.Windows.Forms.Button
 	Friend WithEvents bFilterDescriptionEditor As System.Windows.Forms.Button
-	Friend WithEvents fTranslationEditor As System.Windows.Forms.Button
+	Friend WithEvents bTranslationEditor As System.Windows.Forms.Button
 	Friend WithEvents bSettingsFile As System.Windows.Forms.Button
 	Friend WithEvents bExternalPreview As System.Windows.Forms.Button
 	Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
@@ -39,7 +39,7 @@ Partial Class fOptions
         Me.bKeys = New System.Windows.Forms.Button
         Me.bPluginDir = New System.Windows.Forms.Button
         Me.bFilterDescriptionEditor = New System.Windows.Forms.Button
-        Me.fTranslationEditor = New System.Windows.Forms.Button
+        Me.bTranslationEditor = New System.Windows.Forms.Button
         Me.bSettingsFile = New System.Windows.Forms.Button
         Me.bExternalPreview = New System.Windows.Forms.Button
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
@@ -107,16 +107,16 @@ Partial Class fOptions
         Me.bFilterDescriptionEditor.Tag = ""
         Me.bFilterDescriptionEditor.Text = "Filter Description Editor"
         '
-        'fTranslationEditor
+        'bTranslationEditor
         '
-        Me.fTranslationEditor.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.bTranslationEditor.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.fTranslationEditor.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.fTranslationEditor.Location = New System.Drawing.Point(8, 40)
-        Me.fTranslationEditor.Name = "fTranslationEditor"
-        Me.fTranslationEditor.Size = New System.Drawing.Size(392, 24)
-        Me.fTranslationEditor.TabIndex = 6
-        Me.fTranslationEditor.Text = "Translation Editor"
+        Me.bTranslationEditor.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.bTranslationEditor.Location = New System.Drawing.Point(8, 40)
+        Me.bTranslationEditor.Name = "bTranslationEditor"
+        Me.bTranslationEditor.Size = New System.Drawing.Size(392, 24)
+        Me.bTranslationEditor.TabIndex = 6
+        Me.bTranslationEditor.Text = "Translation Editor"
         '
         'bSettingsFile
         '
@@ -203,7 +203,7 @@ Partial Class fOptions
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.bExternalPreview)
         Me.Controls.Add(Me.bSettingsFile)
-        Me.Controls.Add(Me.fTranslationEditor)
+        Me.Controls.Add(Me.bTranslationEditor)
         Me.Controls.Add(Me.bFilterDescriptionEditor)
         Me.Controls.Add(Me.bPluginDir)
         Me.Controls.Add(Me.bKeys)

@@ -46,7 +46,7 @@ Public Class fOptions
         g.FormMain.cmTreeView.MenuItems(g.Settings.FilterView).PerformClick()
     End Sub
 
-    Private Sub fTranslationEditor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fTranslationEditor.Click
+    Private Sub bTranslationEditor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bTranslationEditor.Click
         Dim f As New fTranslationEditor
         f.ShowDialog()
     End Sub

@@ -255,7 +255,7 @@ Public Class DialogsTests
 
     <Fact>
     Public Sub TranslationEditorOpensFromOptions()
-        UI.Run(Sub() Assert.Contains("Translation Editor", Options(Sub(o) o.fTranslationEditor.PerformClick(), Sub(f) f.Close())))
+        UI.Run(Sub() Assert.Contains("Translation Editor", Options(Sub(o) o.bTranslationEditor.PerformClick(), Sub(f) f.Close())))
     End Sub
 
     <Fact>

@@ -663,18 +663,18 @@ Partial Public Class fMain
 
     Private Sub AddKeyword(ByVal s As String)
         Dim h As Document.DefaultHighlightingStrategy = DirectCast(te.Document.HighlightingStrategy, ICSharpCode.TextEditor.Document.DefaultHighlightingStrategy)
-        Dim x As Document.HighlightRuleSet = DirectCast(h.Rules.Item(0), ICSharpCode.TextEditor.Document.HighlightRuleSet)
-        x.KeyWords.Item(s) = New ICSharpCode.TextEditor.Document.HighlightColor(Color.Blue, False, False)
+        Dim rs As Document.HighlightRuleSet = DirectCast(h.Rules.Item(0), ICSharpCode.TextEditor.Document.HighlightRuleSet)
+        rs.KeyWords.Item(s) = New ICSharpCode.TextEditor.Document.HighlightColor(Color.Blue, False, False)
     End Sub
 
-    Private j As Boolean
+    Private mActivated As Boolean
 
     Private Sub fMain_Activated(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles Me.Activated
         ' Repaints the editor on the first activation only; focus returns to the editor on every
         ' activation.
-        If Not j Then
-            j = True
+        If Not mActivated Then
+            mActivated = True
             Me.Update()
             te.ActiveTextAreaControl.TextArea.Invalidate()
         End If
